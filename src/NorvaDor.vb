@@ -1,0 +1,33 @@
+Imports System.Net
+
+Public Class NorvaDor
+    Dim directoryPath As String = My.Application.Info.DirectoryPath
+    Dim wClient As WebClient = New WebClient()
+    Dim tool As String = directoryPath + "\IXVAREL App Legacy.exe"
+    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        Dim running As Process() = Process.GetProcesses()
+        For Each pro In running
+            If pro.ProcessName = "IXVAREL App Legacy" Then
+                pro.Kill()
+                pro.WaitForExit()
+            End If
+        Next
+        getUpdate()
+    End Sub
+    Sub getUpdate()
+        If IO.File.Exists(tool) Then
+            IO.File.Delete(tool)
+            wClient.DownloadFileAsync(New Uri("https://downloads.example/LegacyAppUpdater/IXVAREL App Legacy.exe"), directoryPath & "\IXVAREL App Legacy.exe")
+            Timer1.Start()
+        Else
+            IO.File.Delete(tool)
+            wClient.DownloadFileAsync(New Uri("https://downloads.example/LegacyAppUpdater/IXVAREL App Legacy.exe"), directoryPath & "\IXVAREL App Legacy.exe")
+            Timer1.Start()
+        End If
+    End Sub
+
+    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
+        Process.Start(directoryPath + "\IXVAREL App Legacy.exe")
+        Application.Exit()
+    End Sub
+End Class
