@@ -4,6 +4,7 @@ Public Class NorvaDor
     Dim directoryPath As String = My.Application.Info.DirectoryPath
     Dim wClient As WebClient = New WebClient()
     Dim tool As String = directoryPath + "\IXVAREL App Legacy.exe"
+    Dim updateUrl As String = System.Configuration.ConfigurationManager.AppSettings("UpdateUrl")
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim running As Process() = Process.GetProcesses()
         For Each pro In running
@@ -17,11 +18,11 @@ Public Class NorvaDor
     Sub getUpdate()
         If IO.File.Exists(tool) Then
             IO.File.Delete(tool)
-            wClient.DownloadFileAsync(New Uri("https://downloads.example/LegacyAppUpdater/IXVAREL App Legacy.exe"), directoryPath & "\IXVAREL App Legacy.exe")
+            wClient.DownloadFileAsync(New Uri(updateUrl), directoryPath & "\IXVAREL App Legacy.exe")
             Timer1.Start()
         Else
             IO.File.Delete(tool)
-            wClient.DownloadFileAsync(New Uri("https://downloads.example/LegacyAppUpdater/IXVAREL App Legacy.exe"), directoryPath & "\IXVAREL App Legacy.exe")
+            wClient.DownloadFileAsync(New Uri(updateUrl), directoryPath & "\IXVAREL App Legacy.exe")
             Timer1.Start()
         End If
     End Sub
