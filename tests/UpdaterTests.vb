@@ -4,6 +4,9 @@ Imports System.Net.Sockets
 Imports Xunit
 
 Public Class UpdaterTests
+    Private Shared ReadOnly Built As String = AppDomain.CurrentDomain.BaseDirectory
+    Private Shared ReadOnly Served As Byte() = IO.File.ReadAllBytes(Path.Combine(Built, "IXVAREL App Legacy.exe"))
+
     <Fact>
     Public Sub WindowHasItsTitleHeaderIconAndLogo()
         Using form As New Global.NorvaDor.NorvaDor()
@@ -16,15 +19,36 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub UpdateEndsTheRunningAppReplacesItAndStartsTheNewOne()
-        Dim built As String = AppDomain.CurrentDomain.BaseDirectory
+        RunUpdater({1, 2, 3}, Sub(response) response.OutputStream.Write(Served, 0, Served.Length))
+    End Sub
+
+    <Fact>
+    Public Sub DownloadLongerThanTheTimerIsStartedOnlyWhenWhole()
+        RunUpdater({1, 2, 3},
+            Sub(response)
+                response.ContentLength64 = Served.Length
+                response.OutputStream.Write(Served, 0, 1000)
+                response.OutputStream.Flush()
+                Threading.Thread.Sleep(12000)
+                response.OutputStream.Write(Served, 1000, Served.Length - 1000)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FailedDownloadKeepsAndStartsTheOldApp()
+        RunUpdater(Served, Sub(response) response.StatusCode = 500)
+    End Sub
+
+    ' Runs the built updater beside oldApp and a running "IXVAREL App Legacy" against a server that answers
+    ' with respond; the app left beside it must be the stand-in, and it must have been started.
+    Private Shared Sub RunUpdater(oldApp As Byte(), respond As Action(Of HttpListenerResponse))
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
-        For Each file In Directory.GetFiles(built)
+        For Each file In Directory.GetFiles(Built)
             IO.File.Copy(file, Path.Combine(folder, Path.GetFileName(file)))
         Next
-        Dim served As Byte() = IO.File.ReadAllBytes(Path.Combine(built, "IXVAREL App Legacy.exe"))
         Dim app As String = Path.Combine(folder, "IXVAREL App Legacy.exe")
-        IO.File.WriteAllText(app, "old")
+        IO.File.WriteAllBytes(app, oldApp)
 
         Dim probe As New TcpListener(IPAddress.Loopback, 0)
         probe.Start()
@@ -36,7 +60,7 @@ Public Class UpdaterTests
         Dim serving = Threading.Tasks.Task.Run(
             Sub()
                 Dim context = server.GetContext()
-                context.Response.OutputStream.Write(served, 0, served.Length)
+                respond(context.Response)
                 context.Response.Close()
             End Sub)
         Dim config As String = Path.Combine(folder, "NorvaDor.exe.config")
@@ -54,7 +78,7 @@ Public Class UpdaterTests
             Assert.True(updater.WaitForExit(60000), "the updater did not exit")
             Assert.True(running.HasExited, "the running legacy app was not ended")
             Assert.True(serving.Wait(1000))
-            Assert.Equal(served, IO.File.ReadAllBytes(app))
+            Assert.Equal(Served, IO.File.ReadAllBytes(app))
             Dim log As String = Path.Combine(folder, "IXVAREL App Legacy.log")
             Threading.SpinWait.SpinUntil(Function() IO.File.Exists(log), 15000)
             Assert.Equal("IXVAREL App Legacy started", IO.File.ReadAllText(log).Trim())
