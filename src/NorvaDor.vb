@@ -6,7 +6,7 @@ Public Class NorvaDor
     Dim tool As String = directoryPath + "\IXVAREL App Legacy.exe"
     Dim download As String = tool & ".download"
     Dim updateUrl As String = System.Configuration.ConfigurationManager.AppSettings("UpdateUrl")
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub NorvaDor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim running As Process() = Process.GetProcesses()
         For Each pro In running
             If pro.ProcessName = "IXVAREL App Legacy" Then
