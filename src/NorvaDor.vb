@@ -7,8 +7,7 @@ Public Class NorvaDor
     Dim download As String = tool & ".download"
     Dim updateUrl As String = System.Configuration.ConfigurationManager.AppSettings("UpdateUrl")
     Private Sub NorvaDor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim running As Process() = Process.GetProcesses()
-        For Each pro In running
+        For Each pro In Process.GetProcesses()
             If pro.ProcessName = "IXVAREL App Legacy" Then
                 pro.Kill()
                 pro.WaitForExit()
