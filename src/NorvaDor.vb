@@ -37,7 +37,7 @@ Public Class NorvaDor
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         If IO.File.Exists(download) Then Return
-        Process.Start(directoryPath + "\IXVAREL App Legacy.exe")
+        Process.Start(tool)
         Application.Exit()
     End Sub
 End Class
